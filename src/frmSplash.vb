@@ -1,0 +1,3 @@
+Public Class frmSplash
+
+End Class
