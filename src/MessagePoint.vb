@@ -43,6 +43,15 @@ Public Class MessagePoint
     ''' </summary>
     Private _PowerPointRunning As Boolean = False
     Private _ret_subscriptionActivationCode As String
+    Private _Presentation As String
+    Private _EndOnKeyboard As Boolean
+    Private _EndOnMouse As Boolean
+    Private _CopyLocal As Boolean
+    Private _Caching As Boolean
+    Private _ScanForUpdates As Boolean
+    Private _SplashScreen As Boolean
+    Private _PowerPointViewerNotFoundMessageGiven As Boolean = False
+    Private _ScreenSaverEnded As Boolean = False
 #End Region
 
 #Region "API declares"

@@ -7,4 +7,6 @@ Module modVersionSpecific
 
     Public _ProductCapabilities_SubscriptionBase As Boolean = False
 
+    Public _PPLIB As Library.Application
+
 End Module
