@@ -6,7 +6,11 @@ Module Viewer
     Sub Main(ByVal args As String())
         Dim line As String = String.Join(" ", args)
         Console.WriteLine(line)
-        IO.File.AppendAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "pptview.log"), line & Environment.NewLine)
+        ' Mono puts the working folder before a program path written with backslashes; the path
+        ' the viewer was started with begins at the first backslash.
+        Dim self As String = Environment.GetCommandLineArgs()(0)
+        If self.Contains("\") Then self = self.Substring(self.IndexOf("\"))
+        IO.File.AppendAllText(IO.Path.Combine(IO.Path.GetDirectoryName(self), "pptview.log"), line & Environment.NewLine)
         Threading.Thread.Sleep(Threading.Timeout.Infinite)
     End Sub
 End Module
