@@ -929,9 +929,7 @@ Public Class MessagePoint
                     )
                 Try
 
-                    ' This reads the saved My.Settings.EndOnMouse value, not the EndOnMouse
-                    ' property of this object.
-                    If Not My.Settings.EndOnMouse Then
+                    If Not EndOnMouse Then
 
                         'Even if initially the presentation is looped until stopped,
                         'we only want to run it once:

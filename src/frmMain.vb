@@ -181,7 +181,7 @@ Public Class frmMain
     End Sub
 
     Private Sub _HK_KeyPressed(ByVal code As Integer) Handles _HK.KeyPressed
-        If My.Settings.EndOnKeyboard Or code = 27 Then
+        If MP.EndOnKeyboard Or code = 27 Then
             _PPLIB.Logging.LogMessageToFile("KeyPress detected and stopping")
             _HK.StopListen()
             Dim thrEndScreenSaver As New System.Threading.Thread(AddressOf MP.EndScreenSaverThread)
@@ -190,7 +190,7 @@ Public Class frmMain
     End Sub
 
     Private Sub tmrMouseMove_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmrMouseMove.Tick
-        If My.Settings.EndOnMouse = True Then
+        If MP.EndOnMouse = True Then
             Static cursor_x As Integer = Cursor.Position.X
             Static cursor_y As Integer = Cursor.Position.Y
             If (Cursor.Position.X <> cursor_x) Or (Cursor.Position.Y <> cursor_y) Then
