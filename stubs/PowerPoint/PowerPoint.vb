@@ -85,24 +85,12 @@ Namespace Microsoft.Office.Interop.PowerPoint
     End Class
 
     Public Class Presentations
+        Inherits OneBasedList(Of Presentation)
         Private ReadOnly _Application As Application
-        Friend ReadOnly Items As New List(Of Presentation)
 
         Friend Sub New(ByVal application As Application)
             _Application = application
         End Sub
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return Items.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(ByVal index As Integer) As Presentation
-            Get
-                Return Items(index - 1)
-            End Get
-        End Property
 
         ''' <summary>
         ''' Opens a file that exists; a .pptx gives one slide for each slide part it holds.
@@ -167,19 +155,7 @@ Namespace Microsoft.Office.Interop.PowerPoint
     End Class
 
     Public Class Slides
-        Friend ReadOnly Items As New List(Of Slide)
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return Items.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(ByVal index As Integer) As Slide
-            Get
-                Return Items(index - 1)
-            End Get
-        End Property
+        Inherits OneBasedList(Of Slide)
     End Class
 
     Public Class Slide
@@ -197,7 +173,14 @@ Namespace Microsoft.Office.Interop.PowerPoint
     End Class
 
     Public Class SlideShowWindows
-        Friend ReadOnly Items As New List(Of SlideShowWindow)
+        Inherits OneBasedList(Of SlideShowWindow)
+    End Class
+
+    ''' <summary>
+    ''' PowerPoint's collections count from 1.
+    ''' </summary>
+    Public MustInherit Class OneBasedList(Of T)
+        Friend ReadOnly Items As New List(Of T)
 
         Public ReadOnly Property Count As Integer
             Get
@@ -205,7 +188,7 @@ Namespace Microsoft.Office.Interop.PowerPoint
             End Get
         End Property
 
-        Default Public ReadOnly Property Item(ByVal index As Integer) As SlideShowWindow
+        Default Public ReadOnly Property Item(ByVal index As Integer) As T
             Get
                 Return Items(index - 1)
             End Get
