@@ -46,20 +46,23 @@ Friend Module Helpers
         Throw New Xunit.Sdk.XunitException("No window named " & name)
     End Function
 
+    ''' <summary>Waits for a window, lets it settle, and clicks at x, y within it.</summary>
+    Friend Sub ClickIn(ByVal name As String, ByVal x As Integer, ByVal y As Integer)
+        Dim window As String = WaitForWindow(name)
+        Thread.Sleep(500)
+        Xdo("mousemove --window " & window & " " & x & " " & y & " click 1")
+    End Sub
+
     ''' <summary>Clicks into the options dialog's presentation box, types text and presses key.</summary>
     Friend Sub AnswerOptions(ByVal text As String, ByVal key As String)
-        Dim label As String = WaitForWindow("Presentation:")
-        Thread.Sleep(500)
-        Xdo("mousemove --window " & label & " 120 6 click 1")
+        ClickIn("Presentation:", 120, 6)
         If text <> "" Then Xdo("type --delay 10 """ & text & """")
         Xdo("key " & key)
     End Sub
 
     ''' <summary>Presses the OK button of a message box.</summary>
     Friend Sub AnswerMessage()
-        Dim button As String = WaitForWindow("OK")
-        Thread.Sleep(500)
-        Xdo("mousemove --window " & button & " 10 10 click 1")
+        ClickIn("OK", 10, 10)
     End Sub
 
     Friend Sub AssertEnds(ByVal p As Process)
