@@ -399,8 +399,8 @@ Public Class MessagePoint
 
                 _LocalPresentation = GetTempFileName()
                 ' The extension is taken from the source so the file keeps its type for the
-                ' viewer and for file association. For example, C:\Temp\tmp1A2B.tmp with
-                ' source show.pptx becomes C:\Temp\tmp1A2B.pptx.
+                ' viewer and for file association. For example, C:\Temp\x1y2z3a4.b5c with
+                ' source show.pptx becomes C:\Temp\x1y2z3a4.pptx.
                 _LocalPresentation = Path.GetDirectoryName( _
                                 _LocalPresentation) & _
                                 Path.DirectorySeparatorChar & _
@@ -547,7 +547,7 @@ Public Class MessagePoint
     ''' <summary>
     ''' The temp path is chosen in this order. First, the TempFolder ini value, when the ini
     ''' file exists and has that key. Next, a folder under My Documents, unless the process runs
-    ''' as LOCAL SERVICE. Last, a fixed MessagePoint.pptx in %TEMP%. Any error returns Nothing.
+    ''' as LOCAL SERVICE. Last, a MessagePoint folder in %TEMP%. Any error returns Nothing.
     ''' </summary>
     Private Function GetTempFileName() As String
         Try
@@ -556,10 +556,8 @@ Public Class MessagePoint
                 "\" & My.Application.Info.CompanyName & "\" & _
                 My.Application.Info.ProductName & ".ini") Then
                 If Not ReadIni("Variables", "TempFolder") Is Nothing Then
-                    ' Path.GetTempFileName creates an empty file in the user's temp folder;
-                    ' only its name is reused here.
-                    Dim strTempFileName As String = Path.GetTempFileName
-                    strTempFileName = Path.GetFileName(strTempFileName)
+                    ' Only a random name is made here; no file is created.
+                    Dim strTempFileName As String = Path.GetRandomFileName
                     Dim strFolder As String
                     strFolder = ReadIni("Variables", "TempFolder")
                     If Not strFolder.EndsWith("\") Then
@@ -572,8 +570,7 @@ Public Class MessagePoint
 
             If Environment.UserName <> "LOCAL SERVICE" Then
 
-                Dim strTempFileName As String = Path.GetTempFileName
-                strTempFileName = Path.GetFileName(strTempFileName)
+                Dim strTempFileName As String = Path.GetRandomFileName
 
                 Return String.Concat( _
                 My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\" & My.Application.Info.CompanyName & "\" & My.Application.Info.ProductName & "\", _
@@ -581,7 +578,9 @@ Public Class MessagePoint
 
             End If
 
-            Return Environment.GetEnvironmentVariable("TEMP") & "\MessagePoint.pptx"
+            ' A folder of its own, since the constructor empties the temp folder, and a fresh
+            ' name for each copy, as above.
+            Return Environment.GetEnvironmentVariable("TEMP") & "\MessagePoint\" & Path.GetRandomFileName
         Catch
             Return Nothing
         End Try

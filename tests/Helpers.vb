@@ -18,18 +18,23 @@ Friend Module Helpers
         Return folder
     End Function
 
-    Friend Function RunTool(ByVal fileName As String, ByVal arguments As String, Optional ByVal home As String = Nothing, Optional ByVal wait As Boolean = True, Optional ByVal folder As String = "") As Process
+    ''' <summary>Runs a program; with serviceTemp, as the LOCAL SERVICE account with that TEMP folder.</summary>
+    Friend Function RunTool(ByVal fileName As String, ByVal arguments As String, Optional ByVal home As String = Nothing, Optional ByVal wait As Boolean = True, Optional ByVal folder As String = "", Optional ByVal serviceTemp As String = Nothing) As Process
         Dim info As New ProcessStartInfo(fileName, arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = folder}
         info.EnvironmentVariables("MONO_IOMAP") = "all"
         If home IsNot Nothing Then info.EnvironmentVariables("HOME") = home
+        If serviceTemp IsNot Nothing Then
+            info.EnvironmentVariables("USER") = "LOCAL SERVICE"
+            info.EnvironmentVariables("TEMP") = serviceTemp
+        End If
         Dim p As Process = Process.Start(info)
         If wait Then Assert.True(p.WaitForExit(60000), fileName & " " & arguments & " did not end")
         Return p
     End Function
 
     ''' <summary>Starts the program with one argument; it ends by itself or when its dialog is answered.</summary>
-    Friend Function StartProgram(ByVal home As String, ByVal argument As String) As Process
-        Return RunTool("mono", """" & Path.Combine(BinFolder, "MP20std.exe") & """ " & argument, home, False)
+    Friend Function StartProgram(ByVal home As String, ByVal argument As String, Optional ByVal serviceTemp As String = Nothing) As Process
+        Return RunTool("mono", """" & Path.Combine(BinFolder, "MP20std.exe") & """ " & argument, home, False, serviceTemp:=serviceTemp)
     End Function
 
     Friend Function Xdo(ByVal arguments As String) As String

@@ -23,6 +23,12 @@ Public Class JobTests
         Assert.Contains("MessagePoint 2.0.0.0", log)
         Assert.Contains("Starting MessagePoint Standard edition with arguments /p", log)
         Assert.Contains("Ending MessagePoint Standard edition", log)
+
+        ' As LOCAL SERVICE, the start-up clean-up keeps to a folder of its own under TEMP.
+        Dim temp As String = NewFolder()
+        File.WriteAllText(Path.Combine(temp, "other.txt"), "")
+        AssertEnds(StartProgram(home, "/p", temp))
+        Assert.True(File.Exists(Path.Combine(temp, "other.txt")))
     End Sub
 
     <Fact>
