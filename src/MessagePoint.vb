@@ -501,10 +501,13 @@ Public Class MessagePoint
                 _Process = System.Diagnostics.Process.Start( _
                     _LocalPresentation _
                     )
-                _Process.EnableRaisingEvents = True
-                _PPLIB.Logging.LogMessageToFile( _
-                    "PID=" & _
-                    _Process.Id)
+                ' No process comes back when a program already running takes the document over.
+                If Not _Process Is Nothing Then
+                    _Process.EnableRaisingEvents = True
+                    _PPLIB.Logging.LogMessageToFile( _
+                        "PID=" & _
+                        _Process.Id)
+                End If
 
             Case enumStartMode.AsPowerPointViewer
                 If _PPTViewer <> "" Then
