@@ -1300,6 +1300,7 @@ Public Class MessagePoint
                 ' Any difference counts, not only a newer time, so restoring an older copy of
                 ' the file also restarts the show.
                 If latestPresentationInfo.LastWriteTimeUtc <> _PresentationInfo.LastWriteTimeUtc Then
+                    Dim shownPresentationInfo As FileInfo = _PresentationInfo
 
                     ' This sleep is safe to hold because the timer has AutoReset False. No
                     ' second tick can run while this one waits and restarts the show. The
@@ -1321,7 +1322,11 @@ Public Class MessagePoint
                     Try
                         StartScreenSaver()
                     Catch ex As Exception
-
+                        ' The failure is logged, and the snapshot of the shown file and a scan
+                        ' timer are kept, so the next tick tries the restart again.
+                        _PPLIB.Logging.LogMessageToFile("Failed to restart the screensaver. " & ex.Message)
+                        _PresentationInfo = shownPresentationInfo
+                        If _tmrScanForUpdates Is Nothing Then _tmrScanForUpdates = New Timers.Timer(10000) With {.AutoReset = False}
                     End Try
 
                 End If
@@ -1331,9 +1336,8 @@ Public Class MessagePoint
             _PPLIB.Logging.LogMessageToFile("Failed to scan for presentation updates. " & ex.Message)
         Finally
             If Not _tmrScanForUpdates Is Nothing Then
-                ' If StartScreenSaver failed before creating a new timer, the field is Nothing
-                ' here and scanning stops for good. Otherwise the timer started by
-                ' StartScreenSaver is started again, which has no further effect.
+                ' After a restart, the timer started by StartScreenSaver is started again,
+                ' which has no further effect.
                 _tmrScanForUpdates.Start()
             End If
 

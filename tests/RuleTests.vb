@@ -22,6 +22,14 @@ Public Class RuleTests
         Return RunTool("pgrep", "-af pptview.exe").StandardOutput.ReadToEnd()
     End Function
 
+    Private Shared Sub WaitUntil(ByVal condition As Func(Of Boolean))
+        For i As Integer = 1 To 400
+            If condition() Then Return
+            Thread.Sleep(100)
+        Next
+        Assert.True(condition())
+    End Sub
+
     Private Shared Function Find(ByVal parent As Control, ByVal name As String) As Object
         Return parent.Controls.Find(name, True)(0)
     End Function
@@ -107,14 +115,19 @@ Public Class RuleTests
         File.Copy(Path.Combine(BinFolder, "pptview.exe"), ViewerFolder & "/pptview.exe")
         Try
             mp = NewMessagePoint(show)
+            mp.ScanForUpdates = True
             mp.StartScreenSaver()
             Dim viewerLog As String = ViewerFolder & "/pptview.log"
-            For i As Integer = 1 To 100
-                If File.Exists(viewerLog) Then Exit For
-                Thread.Sleep(100)
-            Next
+            WaitUntil(Function() File.Exists(viewerLog))
             Assert.Equal("/s " & show, File.ReadAllText(viewerLog).Trim())
             Assert.NotEqual("", ViewerProcesses())
+
+            ' An update whose restart fails is logged, and the scan goes on: once the
+            ' presentation is back, the show starts again.
+            File.Delete(show)
+            WaitUntil(Function() ReadLog(Environment.GetEnvironmentVariable("HOME")).Contains("Failed to restart the screensaver. Cannot locate presentation"))
+            File.WriteAllText(show, "")
+            WaitUntil(Function() File.ReadAllLines(viewerLog).Length = 2)
             mp.EndScreenSaver(False, False)
             Assert.Equal("", ViewerProcesses())
         Finally
