@@ -1041,7 +1041,6 @@ Public Class MessagePoint
 
                     System.Windows.Forms.Application.DoEvents()
                     BringPowerPointToFront(WN.Presentation.FullName)
-                    Runtime.InteropServices.Marshal.ReleaseComObject(WN)
                     System.Windows.Forms.Application.DoEvents()
 
                     _PPLIB.Logging.LogMessageToFile( _
