@@ -1076,6 +1076,7 @@ Public Class MessagePoint
             filename = Path.GetFileName(filename)
 
             For Each p In Process.GetProcesses
+                Found = False
                 ' Processes without a window title are skipped.
                 If p.MainWindowTitle.Length > 0 Then
                     If p.ProcessName = "POWERPNT" Then

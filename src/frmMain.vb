@@ -147,13 +147,13 @@ Public Class frmMain
             End Select
 
         Catch ex As Exception
-            _PPLIB.Logging.LogMessageToFile("Error: " & ex.Message)
+            _PPLIB?.Logging.LogMessageToFile("Error: " & ex.Message)
             MessageBox.Show(
             ex.Message,
             My.Application.Info.ProductName,
             MessageBoxButtons.OK,
             MessageBoxIcon.Error)
-            _PPLIB.Logging.LogMessageToFile("Ending " & MP.ProgramName)
+            _PPLIB?.Logging.LogMessageToFile("Ending " & MP?.ProgramName)
             End
         End Try
 

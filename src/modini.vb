@@ -28,22 +28,23 @@ Friend Module modini
     End Function
 
     ''' <summary>
-    ''' A Nothing Key deletes the section, and a Nothing Value deletes the key.
+    ''' A Nothing Key deletes the section, and a Nothing Value deletes the key. A failed write,
+    ''' which the API reports as a zero return, is retried once and then raised.
     ''' </summary>
     Public Sub WriteIni(ByRef Section As String, ByRef Key As String, ByRef Value As String)
         Dim strFile As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonApplicationData) & "\ValneRio" & "\MessagePoint.INI"
         If strFile.Length > 0 Then
             On Error GoTo Fout
-            Call WritePrivateProfileString(Section, Key, Value, strFile)
+            If WritePrivateProfileString(Section, Key, Value, strFile) = 0 Then Throw New System.ComponentModel.Win32Exception()
             Exit Sub
 Fout:
             ' A failed first write is retried once, and a second failure goes to Fout2.
             On Error GoTo Fout2
             If strFile.Length <= 0 Then Exit Sub
-            Call WritePrivateProfileString(Section, Key, Value, strFile)
+            If WritePrivateProfileString(Section, Key, Value, strFile) = 0 Then Throw New System.ComponentModel.Win32Exception()
             Exit Sub
 Fout2:
-            Err.Raise(Err.Description)
+            Err.Raise(Err.Number, , Err.Description)
         End If
     End Sub
 #End Region 'Entree en uittree in COMMONTAPPDATA files"

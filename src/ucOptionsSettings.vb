@@ -74,6 +74,7 @@ Public Class ucOptionsSettings
                 Me.Presentation = ctrlOpenFileDialog.FileName
             End If
         End If
+        ctrlOpenFileDialog.Dispose()
     End Sub
 
     Private Sub ucOptionsSettings_Load(sender As Object, e As EventArgs) Handles MyBase.Load
