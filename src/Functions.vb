@@ -25,7 +25,6 @@ Public Module Functions
             ' An unrecognised assembly name leaves the section empty, so Nothing is returned.
             If strsection <> "" Then
                 Dim environmentSettings As ClientSettingsSection = DirectCast(objConfig.GetSection(strsection), ClientSettingsSection)
-                Dim setting As String = environmentSettings.Settings.Get(Key).Value.ValueXml.InnerText
                 If environmentSettings.Settings.Get(Key) Is Nothing Then
                     Return Nothing
                 Else
