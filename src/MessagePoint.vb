@@ -199,8 +199,7 @@ Public Class MessagePoint
         Catch ex As Exception
             ' Constructor errors are shown rather than thrown. The object is still created,
             ' with whatever was set before the failure.
-            Dim msg As String = ex.Message
-            MessageBox.Show(msg)
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -353,13 +352,13 @@ Public Class MessagePoint
                 ' which File.Exists returns False. The path comparison is exact and
                 ' case-sensitive, so the same file spelled with different casing is copied
                 ' again.
-                If File.Exists((If(My.Settings.CachedRemoteFilename, ""))) And _
-                    File.Exists((If(My.Settings.CachedLocalFilename, ""))) And _
+                If File.Exists(If(My.Settings.CachedRemoteFilename, "")) And _
+                    File.Exists(If(My.Settings.CachedLocalFilename, "")) And _
                     My.Settings.CachedRemoteFilename = _Presentation Then
                     _PPLIB.Logging.LogMessageToFile("Cache info: Both files are present")
 
-                    Dim cachedRemote As New FileInfo((If(My.Settings.CachedRemoteFilename, "")))
-                    Dim CachedLocal As New FileInfo((If(My.Settings.CachedLocalFilename, "")))
+                    Dim cachedRemote As New FileInfo(If(My.Settings.CachedRemoteFilename, ""))
+                    Dim CachedLocal As New FileInfo(If(My.Settings.CachedLocalFilename, ""))
 
                     _PPLIB.Logging.LogMessageToFile("Cache info - CachedRemoteFilename: " & _
                         cachedRemote.LastWriteTimeUtc.ToString)
@@ -1096,7 +1095,7 @@ Public Class MessagePoint
 
                             FindWindowString( _
                                  Nothing, _
-                                 p.MainWindowTitle.ToString _
+                                 p.MainWindowTitle _
                                  )
                             Handle = p.MainWindowHandle.ToInt32
                             If Handle > 0 Then
@@ -1142,7 +1141,6 @@ Public Class MessagePoint
         Try
 
             'Stop the PowerPoint application by calling its exit method.
-            Dim cnt As Integer = 1
             _PPLIB.Logging.LogMessageToFile("Stop PowerPoint")
             If 1 = 1 Then
                 Try
@@ -1238,9 +1236,6 @@ Public Class MessagePoint
                     End Try
                 Catch ex As Exception
                     System.Threading.Thread.Sleep(100)
-                    If cnt = 5 Then
-
-                    End If
                 End Try
 
 
@@ -1412,7 +1407,7 @@ Public Class MessagePoint
                     If Found Then
                         FindWindow( _
                              Nothing, _
-                             p.MainWindowTitle.ToString _
+                             p.MainWindowTitle _
                              )
                         Handle = p.MainWindowHandle.ToInt32
                         If Handle > 0 Then
