@@ -181,7 +181,7 @@ Public Class frmMain
     End Sub
 
     Private Sub _HK_KeyPressed(ByVal code As Integer) Handles _HK.KeyPressed
-        If MP.EndOnKeyboard Or code = 27 Then
+        If MP.EndOnKeyboard Or code = Keys.Escape Then
             _PPLIB.Logging.LogMessageToFile("KeyPress detected and stopping")
             _HK.StopListen()
             Dim thrEndScreenSaver As New System.Threading.Thread(AddressOf MP.EndScreenSaverThread)
