@@ -41,19 +41,19 @@ Public Class frmMain
             If My.Application.CommandLineArgs.Count > 0 Then
                 sParam = My.Application.CommandLineArgs(0).ToLower(System.Globalization.CultureInfo.InvariantCulture).Trim()
                 If sParam.Length >= 2 Then sParam = sParam.Substring(0, 2)
-                _PPLIB.Logging.LogMessageToFile("Starting " & MP.ProgramName & " with arguments " & sParam.ToString)
+                _PPLIB.Logging.LogMessageToFile("Starting " & MP.ProgramName & " with arguments " & sParam)
             End If
 
             If (sParam = "/s") Or (sParam = "/S") Then
-                Dim b As Boolean = True
+                Dim NoPresentation As Boolean = True
                 If My.Settings.Presentation <> "" Then
-                    b = False
+                    NoPresentation = False
                 ElseIf IO.File.Exists(fileName) Then
                     If ReadAppSetting(fileName, "Presentation") <> "" Then
-                        b = False
+                        NoPresentation = False
                     End If
                 End If
-                If b = True Then sParam = "/c"
+                If NoPresentation = True Then sParam = "/c"
             End If
 
             Select Case sParam
