@@ -2,9 +2,9 @@ Imports System.IO
 Imports System.Threading
 
 ''' <summary>
-''' The rules that the jobs rest on, through the program's own classes, made as frmMain makes them.
+''' The program's own classes, made as frmMain makes them.
 ''' </summary>
-Public Class RuleTests
+Public Class ComponentTests
 
     Private Const ViewerFolder As String = "/Microsoft Office/Office15"
 

@@ -3,10 +3,10 @@ Imports System.IO
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' One test a job: each starts MP20std.exe with its argument, answers its dialog and reads what
-''' the program left behind.
+''' Each starts MP20std.exe with its argument, as Windows or a user starts it, answers its dialog
+''' and reads what the program left behind.
 ''' </summary>
-Public Class JobTests
+Public Class ProgramTests
 
     ''' <summary>Starts the program, answers its options dialog and waits for it to end.</summary>
     Private Shared Sub Configure(ByVal home As String, ByVal text As String, ByVal key As String, Optional ByVal argument As String = "/c")
